@@ -51,6 +51,7 @@ Public Class Main
         ' The window is restored before its size is read, so the normal-window size is saved.
         Me.WindowState = FormWindowState.Normal
         My.Settings.MainSize = Me.Size
+        My.Settings.Save()
     End Sub
 
     Private Sub cboTextStyle_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboTextStyle.SelectedIndexChanged

@@ -31,4 +31,19 @@ Public Class MainTests
         Assert.Equal("Standard", styles.Text)
         Assert.Equal(3, Find(Of NumericUpDown)("nudAngle").DecimalPlaces)
     End Sub
+
+    <Fact>
+    Public Sub HistorySizeAndPlaceComeBackOnTheNextStart()
+        Dim text = "J12 " & Guid.NewGuid().ToString()
+        Start()
+        Find(Of ComboBox)("cboText").Text = text
+        Find(Of Button)("btnExecute").PerformClick()
+        Form.Size = New Drawing.Size(420, 100)
+        Form.Location = New Drawing.Point(30, 40)
+        Form.Close()
+        Start()
+        Assert.Equal(text, Find(Of ComboBox)("cboText").Items(0))
+        Assert.Equal(New Drawing.Size(420, 100), Form.Size)
+        Assert.Equal(New Drawing.Point(30, 40), Form.Location)
+    End Sub
 End Class
