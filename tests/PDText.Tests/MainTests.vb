@@ -16,6 +16,54 @@ Public Class MainTests
         Return CType(CObj(Form.Controls(name)), T)
     End Function
 
+    ' A menu entry, by the names of the entries leading to it.
+    Private Sub ClickMenu(ParamArray path As String())
+        Dim item = Form.ContextMenuStrip.Items(path(0))
+        For Each name In path.Skip(1)
+            item = CType(item, ToolStripMenuItem).DropDownItems(name)
+        Next
+        item.PerformClick()
+    End Sub
+
+    Private Shared Sub Raise(target As Object, method As String, e As EventArgs)
+        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
+    End Sub
+
+    Private ReadOnly Property View As MicroStationDGN.View
+        Get
+            Return Application.OpenForms.OfType(Of MicroStationDGN.View).Last()
+        End Get
+    End Property
+
+    Private ReadOnly Property Host As MicroStationDGN.Application
+        Get
+            Return CType(GetType(Main).GetField("MSApp", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form), MicroStationDGN.Application)
+        End Get
+    End Property
+
+    Private Function PlacedTexts() As String()
+        Return IO.File.ReadAllLines(DesignFile).Where(Function(line) line.StartsWith("Text" & vbTab)).ToArray()
+    End Function
+
+    ' The history as Main_Load fills it from the settings.
+    Private Function FillHistory(ParamArray entries As String()) As ComboBox
+        Dim history = Find(Of ComboBox)("cboText")
+        history.Items.Clear()
+        history.Items.AddRange(entries)
+        history.AutoCompleteCustomSource.Clear()
+        history.AutoCompleteCustomSource.AddRange(entries)
+        Return history
+    End Function
+
+    ' The user's OK, then the host's cursor move and click at (x, y).
+    Private Sub Place(text As String, x As Double, y As Double)
+        Find(Of ComboBox)("cboText").Text = text
+        Find(Of Button)("btnExecute").PerformClick()
+        Dim point As New MicroStationDGN.Point3d With {.X = x, .Y = y}
+        Form.Dynamics(point, View, MicroStationDGN.MsdDrawingMode.msdDrawingModeTemporary)
+        Form.DataPoint(point, View)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each open In Application.OpenForms.Cast(Of Form).ToArray()
             open.Close()
@@ -30,6 +78,106 @@ Public Class MainTests
         Assert.Equal({"Standard", "Title"}, styles.Items.Cast(Of String)())
         Assert.Equal("Standard", styles.Text)
         Assert.Equal(3, Find(Of NumericUpDown)("nudAngle").DecimalPlaces)
+    End Sub
+
+    <Fact>
+    Public Sub PlaceTextAtEachClickTurnedByTheAngle()
+        Start()
+        Find(Of Button)("btnExecute").PerformClick()
+        Raise(View, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Assert.Empty(PlacedTexts())
+
+        Dim text = "J3 " & Guid.NewGuid().ToString()
+        Find(Of NumericUpDown)("nudAngle").Value = 30
+        Place(text, 10, 20)
+        Place(text, 40, 50)
+        Form.Reset()
+        Raise(View, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+
+        Assert.Equal({String.Join(vbTab, "Text", 10, 20, 0, 30, "Standard", text),
+                      String.Join(vbTab, "Text", 40, 50, 0, 30, "Standard", text)}, PlacedTexts())
+        Dim history = Find(Of ComboBox)("cboText").Items.Cast(Of String)()
+        Assert.Equal(text, history.First())
+        Assert.Equal(1, history.Count(Function(entry) entry = text))
+        Assert.Contains("Place Text", View.Text)
+    End Sub
+
+    <Fact>
+    Public Sub AtTheCapANewTextRemovesTheLastEntry()
+        Start()
+        Dim history = FillHistory(Enumerable.Range(0, 5000).Select(Function(i) "T" & i).ToArray())
+        Place("New", 0, 0)
+        Assert.Equal(5000, history.Items.Count)
+        Assert.Equal("New", history.Items(0))
+        Assert.DoesNotContain("T4999", history.Items.Cast(Of String)())
+        Assert.Equal(history.Items.Cast(Of String)(), history.AutoCompleteCustomSource.Cast(Of String)())
+    End Sub
+
+    <Fact>
+    Public Sub ChosenStyleIsUsedForTheNextText()
+        Start()
+        Find(Of ComboBox)("cboTextStyle").Text = "Title"
+        Place("J4", 0, 0)
+        Assert.EndsWith(vbTab & "Title" & vbTab & "J4", PlacedTexts().Single())
+    End Sub
+
+    <Fact>
+    Public Sub AngleGoesToTheHostInRadiansAnd360WrapsToZero()
+        Start()
+        Dim angle = Find(Of NumericUpDown)("nudAngle")
+        angle.Value = 90
+        Assert.Equal(Math.PI / 2, Host.ActiveSettings.Angle, 12)
+        angle.Value = 360
+        Assert.Equal(0D, angle.Value)
+        Assert.Equal(0.0, Host.ActiveSettings.Angle)
+    End Sub
+
+    <Fact>
+    Public Sub PointerEnteringRereadsStyleAndAngleFromTheHost()
+        Start("Angle" & vbTab & "-1.5707963267948966")
+        Host.ActiveSettings.TextStyle = Host.ActiveDesignFile.TextStyles("Title")
+        Raise(Form, "OnMouseEnter", EventArgs.Empty)
+        Assert.Equal("Title", Find(Of ComboBox)("cboTextStyle").Text)
+        Assert.Equal(270D, Find(Of NumericUpDown)("nudAngle").Value)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheDisplayedTextOnly()
+        Start()
+        Dim history = FillHistory("a", "b")
+        history.Text = "c"
+        ClickMenu("cmiDeleteText")
+        Assert.Equal(2, history.AutoCompleteCustomSource.Count)
+        history.Text = "b"
+        ClickMenu("cmiDeleteText")
+        Assert.Equal({"a"}, history.Items.Cast(Of String)())
+        Assert.Equal({"a"}, history.AutoCompleteCustomSource.Cast(Of String)())
+    End Sub
+
+    <Fact>
+    Public Sub SortKeepsTheHistorySorted()
+        Start()
+        Dim history = FillHistory("b", "c", "a")
+        ClickMenu("cmiSortText")
+        Place("ab", 0, 0)
+        Assert.Equal({"a", "ab", "b", "c"}, history.Items.Cast(Of String)())
+    End Sub
+
+    <Fact>
+    Public Sub ClearEmptiesTheHistory()
+        Start()
+        Dim history = FillHistory("a", "b")
+        ClickMenu("cmiEditHistory", "cmiDeleteHistory")
+        Assert.Equal(0, history.Items.Count + history.AutoCompleteCustomSource.Count)
+    End Sub
+
+    <Fact>
+    Public Sub RefreshPutsTheFocusBackInTheTextBox()
+        Start()
+        Form.Activate()
+        Find(Of NumericUpDown)("nudAngle").Focus()
+        ClickMenu("cmiRefresh")
+        Assert.Same(Find(Of ComboBox)("cboText"), Form.ActiveControl)
     End Sub
 
     <Fact>
