@@ -113,8 +113,15 @@ Public Class Main
     End Sub
 
     Private Sub Main_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+        Dim strManual As String = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Torisetsu.pdf")
         Try
-            System.Diagnostics.Process.Start(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Torisetsu.pdf"))
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                ' Mono's Process.Start finds xdg-open for a document but never starts it, so the
+                ' manual is handed to xdg-open here.
+                System.Diagnostics.Process.Start("xdg-open", """" & strManual & """")
+            Else
+                System.Diagnostics.Process.Start(strManual)
+            End If
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         End Try

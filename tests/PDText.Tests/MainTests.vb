@@ -194,4 +194,20 @@ Public Class MainTests
         Assert.Equal(New Drawing.Size(420, 100), Form.Size)
         Assert.Equal(New Drawing.Point(30, 40), Form.Location)
     End Sub
+
+    <Fact>
+    Public Sub HelpOpensTheManualBesideTheProgram()
+        ' The system's viewer, as xdg-open, notes the file it is handed.
+        Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
+        Dim opened = IO.Path.Combine(folder, "opened")
+        IO.File.WriteAllText(IO.Path.Combine(folder, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & opened & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & IO.Path.Combine(folder, "xdg-open")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", folder & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Start()
+        Raise(Form, "OnHelpButtonClicked", New ComponentModel.CancelEventArgs())
+        Threading.SpinWait.SpinUntil(Function() IO.File.Exists(opened) AndAlso IO.File.ReadAllText(opened).Length > 0, 5000)
+        Dim manual = IO.File.ReadAllText(opened).Trim()
+        Assert.Equal(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Main).Assembly.Location), "Torisetsu.pdf"), manual)
+        Assert.True(IO.File.Exists(manual))
+    End Sub
 End Class
