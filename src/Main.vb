@@ -165,6 +165,7 @@ Public Class Main
 
     '入力データポイントのあとにくるイベント
     Public Sub DataPoint(ByRef Point As MicroStationDGN.Point3d, ByVal View As MicroStationDGN.View) Implements MicroStationDGN.IPrimitiveCommandEvents.DataPoint
+        Dynamics(Point, View, MicroStationDGN.MsdDrawingMode.msdDrawingModeTemporary)
         MSApp.ActiveModelReference.AddElement(CType(DynaText, MicroStationDGN.Element))
         View.Redraw()
         ' Restarting the primitive after each placement lets the user keep clicking to place more
@@ -174,8 +175,8 @@ Public Class Main
 
     Public Sub Dynamics(ByRef Point As MicroStationDGN.Point3d, ByVal View As MicroStationDGN.View, ByVal DrawMode As MicroStationDGN.MsdDrawingMode) Implements MicroStationDGN.IPrimitiveCommandEvents.Dynamics
         Dim dblAngle As Double = 0.0
-        ' The preview element is rebuilt on every cursor move. DataPoint adds whichever element
-        ' was built last, so the placed text sits where the preview was.
+        ' The preview element is rebuilt on every cursor move. DataPoint rebuilds it at the
+        ' entered point before adding it, so the placed text sits where the user clicked.
         DynaText = MSApp.CreateTextElement1(Nothing, SelectKeyword, Point, MSApp.Matrix3dIdentity)
         If nudAngle.Value <> 0 Then
             dblAngle = Convert.ToDouble(nudAngle.Value) / 180 * Math.PI

@@ -89,12 +89,20 @@ Public Class MainTests
 
         Dim text = "J3 " & Guid.NewGuid().ToString()
         Find(Of NumericUpDown)("nudAngle").Value = 30
+        ' A point entered before any cursor move, and one entered away from the last preview.
+        Dim entered As New MicroStationDGN.Point3d With {.X = 70, .Y = 80}
+        Find(Of ComboBox)("cboText").Text = text
+        Find(Of Button)("btnExecute").PerformClick()
+        Form.DataPoint(entered, View)
         Place(text, 10, 20)
+        Form.DataPoint(entered, View)
         Place(text, 40, 50)
         Form.Reset()
         Raise(View, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
 
-        Assert.Equal({String.Join(vbTab, "Text", 10, 20, 0, 30, "Standard", text),
+        Assert.Equal({String.Join(vbTab, "Text", 70, 80, 0, 30, "Standard", text),
+                      String.Join(vbTab, "Text", 10, 20, 0, 30, "Standard", text),
+                      String.Join(vbTab, "Text", 70, 80, 0, 30, "Standard", text),
                       String.Join(vbTab, "Text", 40, 50, 0, 30, "Standard", text)}, PlacedTexts())
         Dim history = Find(Of ComboBox)("cboText").Items.Cast(Of String)()
         Assert.Equal(text, history.First())
