@@ -166,7 +166,7 @@ Public Class Main
     '入力データポイントのあとにくるイベント
     Public Sub DataPoint(ByRef Point As MicroStationDGN.Point3d, ByVal View As MicroStationDGN.View) Implements MicroStationDGN.IPrimitiveCommandEvents.DataPoint
         Dynamics(Point, View, MicroStationDGN.MsdDrawingMode.msdDrawingModeTemporary)
-        MSApp.ActiveModelReference.AddElement(CType(DynaText, MicroStationDGN.Element))
+        MSApp.ActiveModelReference.AddElement(DynaText)
         View.Redraw()
         ' Restarting the primitive after each placement lets the user keep clicking to place more
         ' copies. Reset returns to the default command.
