@@ -87,7 +87,7 @@ Public Class MainTests
         Raise(View, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
         Assert.Empty(PlacedTexts())
 
-        Dim text = "J3 " & Guid.NewGuid().ToString()
+        Dim text = "Placed " & Guid.NewGuid().ToString()
         Find(Of NumericUpDown)("nudAngle").Value = 30
         ' A point entered before any cursor move, and one entered away from the last preview.
         Dim entered As New MicroStationDGN.Point3d With {.X = 70, .Y = 80}
@@ -125,8 +125,8 @@ Public Class MainTests
     Public Sub ChosenStyleIsUsedForTheNextText()
         Start()
         Find(Of ComboBox)("cboTextStyle").Text = "Title"
-        Place("J4", 0, 0)
-        Assert.EndsWith(vbTab & "Title" & vbTab & "J4", PlacedTexts().Single())
+        Place("Titled", 0, 0)
+        Assert.EndsWith(vbTab & "Title" & vbTab & "Titled", PlacedTexts().Single())
     End Sub
 
     <Fact>
@@ -190,7 +190,7 @@ Public Class MainTests
 
     <Fact>
     Public Sub HistorySizeAndPlaceComeBackOnTheNextStart()
-        Dim text = "J12 " & Guid.NewGuid().ToString()
+        Dim text = "Kept " & Guid.NewGuid().ToString()
         Start()
         Find(Of ComboBox)("cboText").Text = text
         Find(Of Button)("btnExecute").PerformClick()
